@@ -1352,7 +1352,7 @@ Public Class FormWeWy
                             Dim TresKlient As String = Doc.CustomerName & Doc.CustomerNIP
                             If Doc.CustomerName <> "" And Doc.CustomerNIP <> "" Then TresKlient = Doc.CustomerName & ", " & Doc.CustomerNIP
                             If TresKlient <> "" Then TresKlient = " (" & TresKlient & ")"
-                            NazwaP = KatalogNaPliki & "Doc_" & Doc.DocType & " " & NazPliku(Doc.DocNumber & TresKlient) & ".txt"
+                            NazwaP = KatalogNaPliki & "Doc_" & NazPliku(Doc.DocType) & " " & NazPliku(Doc.DocNumber & TresKlient) & ".txt"
                             SprawdzNazwePliku(NazwaP)
                             StrmPliku = IO.File.Open(NazwaP, FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
                         Case "Własny dok.", "Własny", "Wlasny" 'dokumenty inne
@@ -1561,6 +1561,8 @@ Public Class FormWeWy
         Return Tresc.Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ").Replace(vbTab, " ").Replace("   ", " ").Replace("  ", " ")
     End Function
     Private Sub PicturePelrimex_Click(sender As Object, e As EventArgs) Handles PicturePelrimex.Click
-        Process.Start("https://vendor.example/etdruk-mobilny-system-wydruku-etykiet/")
+        ' Mono on Linux no longer hands a bare address to the system browser, so xdg-open gets it there.
+        Dim Adres As String = "https://vendor.example/etdruk-mobilny-system-wydruku-etykiet/"
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", Adres) Else Process.Start(Adres)
     End Sub
 End Class
