@@ -26,6 +26,8 @@ Public Class FormWeWy
     End Enum
 
     Private Sub FormWeWy_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono raises Load again when ShowInTaskbar recreates the window; the settings are read once.
+        If OknoGlowne Is Me Then Return
         PanelWysuwany.BackColor = Color.White
         LblRodzajTransm.Text = ""
         OknoGlowne = Me
@@ -1481,8 +1483,9 @@ Public Class FormWeWy
         If Me.MenuPokazUkryjOkno.Text = "Ukryj okno" Then
             MenuPokazUkryjOkno.Text = "Pokaż okno"
             ZapiszTylkoPoz(Me)
-            Me.WindowState = FormWindowState.Minimized
+            ' ShowInTaskbar recreates the window, which Mono can't do for a minimized one.
             Me.ShowInTaskbar = False
+            Me.WindowState = FormWindowState.Minimized
         Else
             MenuPokazUkryjOkno.Text = "Ukryj okno"
             Me.WindowState = FormWindowState.Normal

@@ -42,7 +42,6 @@ Friend Module Pomocnik
         RozlaczKolektor = False
         DaneKolektora = Nothing
         SerwerTCP = Nothing
-        JsonOptions = New JsonSerializerOptions
         If Zegar Is Nothing Then
             Zegar = New Timer With {.Interval = 20}
             AddHandler Zegar.Tick, AddressOf OdpowiedzOkienkom
@@ -72,8 +71,10 @@ Friend Module Pomocnik
         ZapiszParam("Konfiguracja", Nazwa, Wartosc)
     End Sub
 
-    ''' <summary>The main window, created and shown as Application.Run(New FormWeWy) does.</summary>
+    ''' <summary>The main window, created and shown as Application.Run(New FormWeWy) does in a new process.</summary>
     Friend Function UruchomOkno() As FormWeWy
+        JsonOptions = New JsonSerializerOptions
+        ZamknijAplikacje = False
         Dim Okno As New FormWeWy
         Okno.Show()
         Application.DoEvents()
