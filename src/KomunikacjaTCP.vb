@@ -10,11 +10,11 @@ Imports System.Text.Json
 ''' </summary>
 Public Class KomunikacjaTCP
     Private Const SekundyDoNoop As Integer = 5
+    Private Serwer As TcpListener
 
     Public Sub Start()
         ' The thread never keeps the program alive once its window has closed.
         Threading.Thread.CurrentThread.IsBackground = True
-        Dim Serwer As TcpListener
         Try
             Serwer = New TcpListener(IPAddress.Parse(OdczytParam("Konfiguracja", "Adres IP", "0.0.0.0")),
                                      CInt(OdczytParam("Konfiguracja", "Port TCP", "4040")))
@@ -64,7 +64,8 @@ Public Class KomunikacjaTCP
 
     Private Sub CzekajNaKoniec()
         LiczTCPNoop = 0
-        Do Until ZamknijAplikacje OrElse RozlaczKolektor
+        ' A new listener (the configuration saved) takes over, and the collector connects to it.
+        Do Until ZamknijAplikacje OrElse RozlaczKolektor OrElse SerwerTCP IsNot Serwer
             Threading.Thread.Sleep(1000)
             LiczTCPNoop += 1
             Try
