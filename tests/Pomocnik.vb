@@ -154,3 +154,15 @@ Friend Module Pomocnik
         End Using
     End Sub
 End Module
+
+''' <summary>The fixtures that run the main window with a collector: both end as the program does.</summary>
+Public MustInherit Class TestyOknaZKolektorem
+    Protected Okno As FormWeWy
+    Protected Kol As Kolektor
+
+    <TearDown>
+    Public Sub Koniec()
+        Zakoncz(Kol)
+        Kol = Nothing
+    End Sub
+End Class

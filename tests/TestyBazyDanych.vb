@@ -4,22 +4,16 @@ Imports System.Text.Json
 ''' <summary>Jobs 3, 7, 8 and 9 against PostgreSQL through unixODBC, and the rules they rest on.</summary>
 <TestFixture>
 Public Class TestyBazyDanych
+    Inherits TestyOknaZKolektorem
+
     Private Const Mleko As String = "5900541001069"
     Private Const Chleb As String = "5901588017457"
-    Private Okno As FormWeWy
-    Private Kol As Kolektor
 
     <SetUp>
     Public Sub Start()
         Przygotuj()
         Konfiguruj()
         WczytajProdukty()
-    End Sub
-
-    <TearDown>
-    Public Sub Koniec()
-        Zakoncz(Kol)
-        Kol = Nothing
     End Sub
 
     Private Function Pole(Kod As String, Nazwa As String) As JsonElement

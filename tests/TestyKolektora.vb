@@ -7,20 +7,14 @@ Imports System.Text.Json
 ''' <summary>Jobs 4, 5, 6, 10, 11 and 12 against the collector stand-in, and the rules they rest on.</summary>
 <TestFixture>
 Public Class TestyKolektora
-    Private Okno As FormWeWy
-    Private Kol As Kolektor
+    Inherits TestyOknaZKolektorem
+
     Private ReadOnly PlikDokumentow As String = Path.Combine(TestContext.CurrentContext.TestDirectory, "dokumenty.json")
 
     <SetUp>
     Public Sub Start()
         Przygotuj()
         Konfiguruj()
-    End Sub
-
-    <TearDown>
-    Public Sub Koniec()
-        Zakoncz(Kol)
-        Kol = Nothing
     End Sub
 
     Private Function Plik(Nazwa As String) As String

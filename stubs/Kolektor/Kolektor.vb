@@ -46,11 +46,6 @@ Public Class Kolektor
         Klient?.Close()
     End Sub
 
-    ''' <summary>Leaves the program once; Pracuj connects again.</summary>
-    Public Sub Rozlacz()
-        Klient?.Close()
-    End Sub
-
     ' Commands come one after another with no terminator: each is one JSON object.
     Private Sub Obsluguj(Strumien As NetworkStream)
         Dim Bufor As New List(Of Byte)
