@@ -1466,6 +1466,7 @@ Public Class FormWeWy
         End Try
         TimerSprwTle.Stop()
         IkonaTray.Icon = Nothing
+        IkonaTray.Visible = False
         Me.Close()
     End Sub
 

@@ -184,6 +184,7 @@ Public Class TestyKolektora
         OdpowiedzNaPytanie = DialogResult.Yes
         Okno.MenuZamknijAplikacje.PerformClick()
         Assert.That(Okno.IsDisposed, [Is].True)
+        Assert.That(Okno.IkonaTray.Visible, [Is].False, "the tray icon went with the window")
         Assert.That(Czekaj(Function() Not JestPodlaczonyKolektor AndAlso DaneKolektora Is Nothing), [Is].True, "the listener thread let the collector go")
         Assert.That(Sub() Call New TcpClient("127.0.0.1", PortTestowy).Close(), Throws.InstanceOf(Of SocketException))
     End Sub
