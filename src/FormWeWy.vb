@@ -72,7 +72,8 @@ Public Class FormWeWy
             End If
 
             If OdczytParam("Konfiguracja", "Uruchom zminimalizowane", "Nie") = "Tak" Then
-                PokazUkryjApp()
+                ' Called from Load, Mono would show the window afterwards in its normal state: hidden once it is up.
+                BeginInvoke(New MethodInvoker(AddressOf PokazUkryjApp))
             End If
 
             Dim Szyfr As New Szyfrowanie
