@@ -1205,7 +1205,7 @@ Public Class FormWeWy
                     Do While StrumienTCP.DataAvailable
                         LiczTCPNoop = 0
                         ileBajtow = StrumienTCP.Read(OdebraneDane, 0, OdebraneDane.Length)
-                        DaneJSON.Append(System.Text.Encoding.UTF8.GetString(OdebraneDane, 0, ileBajtow))
+                        DaneJSON.Append(TekstTCP(OdebraneDane, ileBajtow))
                     Loop
                     If ileBajtow > 0 Then
                         For i As Integer = 1 To 7

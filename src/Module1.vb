@@ -20,6 +20,8 @@ Module Module1
     Friend DaneKolektora As EtDrukConnectedDivice = Nothing
     Friend LiczTCPNoop As Integer = 0
     Friend ZamknijAplikacje As Boolean = False
+    ' A character whose bytes come in two reads is held back until its last byte arrives.
+    Private DekoderTCP As Decoder = Encoding.UTF8.GetDecoder()
 
     ''' <summary>
     ''' Moves whatever the stream has ready into Bufor and reports whether a message end has
@@ -30,7 +32,7 @@ Module Module1
             ' Any received data resets the idle counter LiczTCPNoop.
             LiczTCPNoop = 0
             Dim Ile As Integer = StrumienTCP.Read(DaneWe, 0, DaneWe.Length)
-            Bufor = Bufor & Encoding.UTF8.GetString(DaneWe, 0, Ile)
+            Bufor = Bufor & TekstTCP(DaneWe, Ile)
         Loop
 
         ' The first '}' anywhere in the buffer counts as the end of the message, and text before
@@ -47,6 +49,13 @@ Module Module1
             LiczCzekaj += 1
         End If
     End Sub
+    ''' <summary>
+    ''' The text of Ile bytes read from the collector, following on from the bytes read before them.
+    ''' </summary>
+    Friend Function TekstTCP(DaneWe() As Byte, Ile As Integer) As String
+        Dim Znaki(DekoderTCP.GetCharCount(DaneWe, 0, Ile) - 1) As Char
+        Return New String(Znaki, 0, DekoderTCP.GetChars(DaneWe, 0, Ile, Znaki, 0))
+    End Function
     ''' <summary>
     ''' Creates the key path under HKEY_CURRENT_USER when it is missing.
     ''' </summary>

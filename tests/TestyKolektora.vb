@@ -72,6 +72,12 @@ Public Class TestyKolektora
         Komunikaty.Clear()
         Okno.ButOdbierz.PerformClick()
         Assert.That(Komunikat("Brak dokumentów do odczytu w pamięci kolektora."), [Is].True)
+
+        ' Reads of 513 bytes: one of them ends inside a two-byte letter of the code.
+        Dim Kod As String = StrDup(600, "Ż")
+        Kol.Dokumenty = New List(Of JsonElement) From {JsonDocument.Parse("{""DocType"":""Inwentaryzacja"",""DocName"":""Łódź"",""Items"":[{""Code"":""" & Kod & """,""Quantity"":1}]}").RootElement}
+        Okno.ButOdbierz.PerformClick()
+        Assert.That(Plik("Doc_Inw. Łódź.txt"), [Is].EqualTo("Linia:Kod{" & Kod & "}Ilosc{1}" & vbCrLf))
     End Sub
 
     <Test>
@@ -112,18 +118,20 @@ Public Class TestyKolektora
             Using Nadawca As New TcpClient("127.0.0.1", CType(Serwer.LocalEndpoint, IPEndPoint).Port), Odbiorca As TcpClient = Serwer.AcceptTcpClient()
                 StrumienTCP = Odbiorca.GetStream()
                 Dim DaneWe(512) As Byte, Bufor As String = "", Koniec As Boolean = False, Licz As Integer = 0
-                Dim Wyslij = Sub(Tekst As String)
-                                 Dim Bajty As Byte() = Encoding.UTF8.GetBytes(Tekst)
+                Dim Wyslij = Sub(Bajty As Byte())
                                  Nadawca.GetStream().Write(Bajty, 0, Bajty.Length)
                                  Czekaj(Function() StrumienTCP.DataAvailable, 2)
                              End Sub
-                Wyslij("NOOP{""Response"":""Status"",""Data"":{""Ser")
+                Dim Wiadomosc As Byte() = Encoding.UTF8.GetBytes("NOOP{""Response"":""Status"",""Data"":{""SerialNumber"":""Ż1""}}")
+                ' The first read ends between the two bytes of "Ż".
+                Dim Podzial As Integer = Array.IndexOf(Wiadomosc, CByte(&HC5)) + 1
+                Wyslij(Wiadomosc.Take(Podzial).ToArray())
                 LiczTCPNoop = 3
                 OdbierzDaneTCP(DaneWe, Bufor, Koniec, Licz)
                 Assert.That(Koniec, [Is].False)
                 Assert.That(Licz, [Is].EqualTo(1))
                 Assert.That(LiczTCPNoop, [Is].EqualTo(0))
-                Wyslij("ialNumber"":""Ż1""}}")
+                Wyslij(Wiadomosc.Skip(Podzial).ToArray())
                 OdbierzDaneTCP(DaneWe, Bufor, Koniec, Licz)
                 Assert.That(Koniec, [Is].True)
                 Assert.That(Bufor, [Is].EqualTo("{""Response"":""Status"",""Data"":{""SerialNumber"":""Ż1""}}"))

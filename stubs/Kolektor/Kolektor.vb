@@ -138,9 +138,12 @@ Public Class Kolektor
         End SyncLock
     End Sub
 
+    ' Letters such as "ł" go as plain UTF-8, not as \u escapes.
+    Private Shared ReadOnly Opcje As New JsonSerializerOptions With {.Encoder = Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping}
+
     ' One answer in one write; the documents and the product stream end with ETX (byte 3).
     Private Shared Sub Wyslij(Strumien As NetworkStream, Odpowiedz As String, Dane As Object, Optional ZEtx As Boolean = False)
-        Dim Tekst As String = JsonSerializer.Serialize(New With {.Response = Odpowiedz, .Data = Dane})
+        Dim Tekst As String = JsonSerializer.Serialize(New With {.Response = Odpowiedz, .Data = Dane}, Opcje)
         Dim Bajty As New List(Of Byte)(Encoding.UTF8.GetBytes(Tekst))
         If ZEtx Then Bajty.Add(3)
         Strumien.Write(Bajty.ToArray(), 0, Bajty.Count)
