@@ -1318,6 +1318,7 @@ Public Class FormWeWy
         End Try
 
         Dim NumerDoc As Integer = 0
+        Dim StrmPliku As FileStream = Nothing
         If wynik Then
             LblRodzajTransm.Text = "Odbieranie danych - zapis dokumentów"
             Try
@@ -1327,7 +1328,6 @@ Public Class FormWeWy
                     Application.DoEvents()
 
                     Dim NazwaP As String = "", JestWydruk As Boolean = False
-                    Dim StrmPliku As FileStream = Nothing
 
                     'Data dokumentu'
                     Dim DataDokumentuDate As Date = Date.MinValue
@@ -1414,7 +1414,9 @@ Public Class FormWeWy
                     End If
                 Next
             Catch ex As Exception
+                If StrmPliku IsNot Nothing Then StrmPliku.Close()
                 MessageBox.Show("Wystąpił błąd podczas zapisu dokumentów na dysku", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                wynik = False
             End Try
         End If
         Return wynik

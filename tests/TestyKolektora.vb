@@ -81,6 +81,17 @@ Public Class TestyKolektora
     End Sub
 
     <Test>
+    Public Sub DocumentsThatCantBeSavedStayOnTheCollector()
+        Okno = UruchomOkno()
+        Kol = PolaczKolektor(Okno)
+        ' A name too long for a file name.
+        Kol.Dokumenty = New List(Of JsonElement) From {JsonDocument.Parse("{""DocType"":""Własny"",""DocName"":""" & StrDup(300, "x") & """,""Items"":[]}").RootElement}
+        Okno.ButOdbierz.PerformClick()
+        Assert.That(Komunikat("W odczytanych danych występują błędy. Proszę ponowić odczyt."), [Is].True)
+        Assert.That(Kol.Dokumenty.Count, [Is].EqualTo(1))
+    End Sub
+
+    <Test>
     Public Sub ReceivingAsksBeforeDeletingWhenSoSet()
         Ustaw("Kasuj bez pytania", "Nie")
         Okno = UruchomOkno()
