@@ -183,16 +183,16 @@ Module Module1
 
     ''' <summary>
     ''' Uses the fewest decimals whose rounded text parses back to the exact value: 1.250 gives 1
-    ''' with N0, 1.3 with N1, then 1.25 with N2. Every comma, decimal or group separator, becomes a
+    ''' with F0, 1.3 with F1, then 1.25 with F2, with no group separators. A decimal comma becomes a
     ''' dot.
     ''' </summary>
     Public Function NumA(Liczba As Decimal) As String
         Dim WynikCo2 As String
         Dim CoIleDwa As Integer = 0
-        WynikCo2 = Liczba.ToString("N" & CoIleDwa)
+        WynikCo2 = Liczba.ToString("F" & CoIleDwa)
         Do While Liczba <> CDec(WynikCo2)
             CoIleDwa += 1
-            WynikCo2 = Liczba.ToString("N" & CoIleDwa)
+            WynikCo2 = Liczba.ToString("F" & CoIleDwa)
         Loop
 
         Dim WynikOk As String = WynikCo2.Replace(",", ".")

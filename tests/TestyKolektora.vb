@@ -122,6 +122,11 @@ Public Class TestyKolektora
     End Sub
 
     <Test>
+    Public Sub NumAWritesQuantitiesWithoutGroupSeparators()
+        Assert.That({NumA(1234.5D), NumA(1250D, 6)}, [Is].EqualTo({"1234.5", "1250  "}))
+    End Sub
+
+    <Test>
     Public Sub OdbierzDaneTCPEndsAtTheFirstBraceAndDropsTextBeforeTheObject()
         Dim Serwer As New TcpListener(IPAddress.Loopback, 0)
         Serwer.Start()
