@@ -322,7 +322,7 @@ Public Class FormWeWy
             Do While OdbcDataReader.Read And Przerwij = False
                 Dim Towar As New EtDruk_Android_OpenDB.EtDrukProduct
                 Towar.code = OdbcDataReader.Item("Kod").ToString.Replace(vbCr, "").Replace(vbLf, "")
-                Towar.name = UsunEnter(OdbcDataReader.Item("Nazwa"))
+                Towar.name = UsunEnter(OdbcDataReader.Item("Nazwa").ToString)
                 If CzyCenaDet AndAlso OdbcDataReader.Item("CenaDet") IsNot DBNull.Value Then
                     Towar.selling_price = OdbcDataReader.Item("CenaDet")
                 End If
@@ -510,6 +510,7 @@ Public Class FormWeWy
                             Przerwij = True
                         End If
                     End If
+                    If Przerwij Then Exit Do
                     StrumienTCP.Write(buffer, 0, buffer.Length)
                     LiczTCPNoop = 0
                     WyslanoTowary = True
