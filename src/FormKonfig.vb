@@ -249,6 +249,7 @@ Public Class FormKonfig
                     End If
                     proby2 += 1
                 End While
+                proby = proby2
                 'wyświetlenie wyników
                 Komunikat = "Połączenie nawiązane pomyślnie" & vbNewLine & _
                             "Zapytanie SQL poprawne"
@@ -314,6 +315,7 @@ Public Class FormKonfig
             PolaczenieSQL.Close()
         Catch ex As Exception
             If BezBleduItabeli = False Then
+                LblProszeCzekac.Visible = False
                 Throw ex
             End If
         End Try
