@@ -166,8 +166,9 @@ Public Class FormKonfig
         LblProszeCzekac.Visible = True
         ' Lets the "Proszę czekać" label paint before the blocking ODBC call.
         Application.DoEvents()
+        Dim PolaczenieSQL As Odbc.OdbcConnection = Nothing
         Try
-            Dim PolaczenieSQL As Odbc.OdbcConnection = Me.DajPolaczenie()
+            PolaczenieSQL = Me.DajPolaczenie()
             Dim cmd As New OdbcCommand
             cmd.Connection = PolaczenieSQL
             ' 7 seconds, matching the connection timeout in DajPolaczenie.
@@ -314,6 +315,7 @@ Public Class FormKonfig
             dr.Close()
             PolaczenieSQL.Close()
         Catch ex As Exception
+            If PolaczenieSQL IsNot Nothing Then PolaczenieSQL.Close()
             If BezBleduItabeli = False Then
                 LblProszeCzekac.Visible = False
                 Throw ex
@@ -385,6 +387,8 @@ Public Class FormKonfig
                         DriverSQL = Path.GetFileNameWithoutExtension(KeyOpenReg.GetValue("Driver")).ToUpper
                     Catch ex As Exception
                         Throw New Exception("Połączenie zaufane tylko dla Microsoft SQL Server 2005, 2008, 2012 i 2014")
+                    Finally
+                        KeyOpenReg.Close()
                     End Try
                     ' SQLNCLI10 and SQLNCLI11 must be tested before the bare SQLNCLI prefix,
                     ' because both also start with it and would get the older driver name.
@@ -470,6 +474,7 @@ Public Class FormKonfig
             If KeyOpenReg IsNot Nothing Then
                 ComboName.Items.Clear()
                 ComboName.Items.AddRange(KeyOpenReg.GetSubKeyNames())
+                KeyOpenReg.Close()
             End If
         Catch ex As Exception
             MessageBox.Show("Brak możliwości pobrania listy połączeń ODBC" & _

@@ -124,6 +124,8 @@ Public Class FormWeWy
                     VDriver = Path.GetFileNameWithoutExtension(RegKey.GetValue("Driver")).ToUpper
                 Catch ex As Exception
                     Throw New Exception("Połączenie zaufane tylko dla Microsoft SQL Server 2005, 2008, 2012 i 2014")
+                Finally
+                    RegKey.Close()
                 End Try
                 If VDriver.StartsWith("SQLNCLI10") Then
                     Polcz.ConnectionString = "Driver={SQL Server Native Client 10.0};Server=" + VServer + ";Database=" + VDB + ";Trusted_Connection=yes;"
@@ -174,6 +176,7 @@ Public Class FormWeWy
         End Try
         'Sprawdzenie połaczenia z kolektorem
         If StatusKolektora() = False Then
+            Polaczenie.Close()
             Pozamykaj()
             Return
         End If
@@ -242,17 +245,20 @@ Public Class FormWeWy
                 Loop
             Else
                 MessageBox.Show("Brak danych do wysłania", "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Polaczenie.Close()
                 Pozamykaj()
                 Return
             End If
             OdbcDataReader.Close()
 
             If i = 0 Then
+                Polaczenie.Close()
                 Pozamykaj()
                 MessageBox.Show("Brak towarów do wysłania.", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
             If CzyEtdruk = False Or CzyNazwa = False Or CzyCenaDet = False Then
+                Polaczenie.Close()
                 Pozamykaj()
                 Dim Komunikat As String = "Brakuje w bazie danych obowiązkowego pola:"
                 If CzyEtdruk = False Then Komunikat &= vbNewLine & " - Kod"
@@ -310,6 +316,7 @@ Public Class FormWeWy
             OdbcDataReader = OdbcCommand.ExecuteReader
             If OdbcDataReader.HasRows = False Then
                 MessageBox.Show("Brak danych do wysłania", "Informacja", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Polaczenie.Close()
                 Pozamykaj()
                 Return
             End If
@@ -640,6 +647,7 @@ Public Class FormWeWy
             Catch ex As Exception
             End Try
         Catch ex As Exception
+            Polaczenie.Close()
             MessageBox.Show("Wystąpił błąd podczas wysyłania danych z bazy do kolektora" & vbNewLine & "(" & ex.Message & ")", "Uwaga", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 

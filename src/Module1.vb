@@ -70,6 +70,7 @@ Module Module1
             Else
                 OtworzKlucz.SetValue(NazwaParam, WartoscParam)
             End If
+            OtworzKlucz.Close()
         Catch ex As Exception
             Throw ex
         End Try
@@ -83,6 +84,7 @@ Module Module1
             Else
                 OtworzKlucz.SetValue(NazwaParam, WartoscParam)
             End If
+            OtworzKlucz.Close()
         Catch ex As Exception
             Throw ex
         End Try
@@ -92,8 +94,9 @@ Module Module1
     ''' in an existing key yields WartoscDomyslna. Multi-strings come back joined with CRLF.
     ''' </summary>
     Friend Function OdczytParam(Grupa As String, PodGrupa As String, NazwaParam As String, WartoscDomyslna As String) As String
+        Dim OtworzKlucz As RegistryKey = Nothing
         Try
-            Dim OtworzKlucz As RegistryKey = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaApl}\\{Grupa}\\{PodGrupa}", False)
+            OtworzKlucz = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaApl}\\{Grupa}\\{PodGrupa}", False)
             If OtworzKlucz Is Nothing Then
                 OtworzKlucz = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaAplOld}\\{Grupa}\\{PodGrupa}", False)
                 If OtworzKlucz Is Nothing Then Return WartoscDomyslna
@@ -112,11 +115,14 @@ Module Module1
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            If OtworzKlucz IsNot Nothing Then OtworzKlucz.Close()
         End Try
     End Function
     Friend Function OdczytParam(Grupa As String, NazwaParam As String, WartoscDomyslna As String) As String
+        Dim OtworzKlucz As RegistryKey = Nothing
         Try
-            Dim OtworzKlucz As RegistryKey = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaApl}\\{Grupa}", False)
+            OtworzKlucz = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaApl}\\{Grupa}", False)
             If OtworzKlucz Is Nothing Then
                 OtworzKlucz = Registry.CurrentUser.OpenSubKey($"SOFTWARE\\PELRIMEX\\{NazwaAplOld}\\{Grupa}", False)
                 If OtworzKlucz Is Nothing Then Return WartoscDomyslna
@@ -135,6 +141,8 @@ Module Module1
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            If OtworzKlucz IsNot Nothing Then OtworzKlucz.Close()
         End Try
     End Function
 
