@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Text.Json
 
-''' <summary>Jobs 3, 7, 8 and 9 against PostgreSQL through unixODBC, and the rules they rest on.</summary>
+''' <summary>The query test, sending and synchronising against PostgreSQL through unixODBC.</summary>
 <TestFixture>
 Public Class TestyBazyDanych
     Inherits TestyOknaZKolektorem

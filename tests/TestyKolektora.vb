@@ -4,7 +4,7 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Text.Json
 
-''' <summary>Jobs 4, 5, 6, 10, 11 and 12 against the collector stand-in, and the rules they rest on.</summary>
+''' <summary>The collector link, receiving, clearing, the window and the tray against the collector stand-in.</summary>
 <TestFixture>
 Public Class TestyKolektora
     Inherits TestyOknaZKolektorem

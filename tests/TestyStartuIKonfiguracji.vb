@@ -1,7 +1,7 @@
 Imports System.Net.Sockets
 Imports Microsoft.Win32
 
-''' <summary>Jobs 1, 2 and 13: the start, the configuration window and the vendor logo.</summary>
+''' <summary>The start, the configuration window and the vendor logo.</summary>
 <TestFixture>
 Public Class TestyStartuIKonfiguracji
     <SetUp>

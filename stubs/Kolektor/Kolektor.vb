@@ -1,5 +1,5 @@
 ' STAND-IN: plays the data collector running the EtDruk Android app, which can't be had here.
-' Written from the commands that src/FormWeWy.vb and src/KomunikacjaTCP.vb send (see PROTOCOL.md):
+' Written from the commands that src/FormWeWy.vb and src/KomunikacjaTCP.vb send:
 ' it connects to the program, keeps its products in memory by code, keeps the database date it is
 ' sent and serves the documents read from a JSON file until they are cleared.
 Imports System.IO
