@@ -162,7 +162,7 @@ Public Class FormKonfig
     ''' </summary>
     Friend Function TestTow(Optional ByVal BezBleduItabeli As Boolean = False, Optional ByVal OknoSQL As FormWynikSQL = Nothing) As Integer
         ' testuję towary
-        Dim proby As Integer = 0
+        Dim LiczbaPozycji As Integer = 0
         LblProszeCzekac.Visible = True
         ' Lets the "Proszę czekać" label paint before the blocking ODBC call.
         Application.DoEvents()
@@ -237,20 +237,20 @@ Public Class FormKonfig
                     If dr.GetName(i).ToLower = "id" Then JestId = True
                 Next
                 ' wyświetlenie danych w datagrid
-                Dim proby2 As Integer = 0
+                Dim IlePozycji As Integer = 0
                 Dim objects(dr.FieldCount - 1) As Object
                 While dr.Read() = True
-                    ' Example: with 350 rows and no OknoSQL, rows 0–199 are added and proby2 ends
+                    ' Example: with 350 rows and no OknoSQL, rows 0–199 are added and IlePozycji ends
                     ' at 350.
-                    If proby2 < 200 Or Not OknoSQL Is Nothing Then
+                    If IlePozycji < 200 Or Not OknoSQL Is Nothing Then
                         For i As Integer = 0 To dr.FieldCount - 1
                             objects(i) = dr(i)
                         Next
                         FormWynikSQL.DataGridViewWynik.Rows.Add(objects)
                     End If
-                    proby2 += 1
+                    IlePozycji += 1
                 End While
-                proby = proby2
+                LiczbaPozycji = IlePozycji
                 'wyświetlenie wyników
                 Komunikat = "Połączenie nawiązane pomyślnie" & vbNewLine & _
                             "Zapytanie SQL poprawne"
@@ -267,10 +267,10 @@ Public Class FormKonfig
                 End If
                 ' liczba pozycji
                 Komunikat &= vbNewLine & vbNewLine & _
-                    "Liczba wszystkich pozycji: " & proby2
+                    "Liczba wszystkich pozycji: " & IlePozycji
                 ' The strict > means exactly 200 rows gets no truncation note, since all of them
                 ' were shown.
-                If proby2 > 200 And OknoSQL Is Nothing Then Komunikat &= vbNewLine & _
+                If IlePozycji > 200 And OknoSQL Is Nothing Then Komunikat &= vbNewLine & _
                      "a wyświetlonych jest tylko 200 pierwszych."
                 ' czy sa opcjonalne pola EtDruk i inne?
                 Dim OpcjonalnePolaBrak As String = ""
@@ -324,7 +324,7 @@ Public Class FormKonfig
         LblProszeCzekac.Visible = False
         Application.DoEvents()
 
-        Return proby
+        Return LiczbaPozycji
     End Function
 
     ''' <summary>

@@ -678,7 +678,7 @@ Public Class FormWeWy
             Dim buforKolektor(4096) As Byte
             Dim bufTemp(4096) As Byte
             Dim StartIndex As Integer = 0
-            Dim PozSribt As Integer = -1
+            Dim PozEtx As Integer = -1
             Dim DlugKompletnejLini As Integer = 0
             Dim BufTail() As Byte = {125, 125, 3} '}}<ETX> (znaki od końca zapytania JSON) - prawidłowe zakończenie zapytania od kolektora
             If StrumienTCP.DataAvailable Then StrumienTCP.Read(buforKolektor, 0, buforKolektor.Length) 'czyszczenie bufora
@@ -694,10 +694,10 @@ Public Class FormWeWy
                     ileBajtow = StrumienTCP.Read(bufor, 0, bufor.Length)
                     bufor.ToArray.CopyTo(buforKolektor, DlugKompletnejLini)
                     DlugKompletnejLini += ileBajtow
-                    PozSribt = buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).IndexOf(CType(3, [Byte]))
-                    Do While PozSribt > 32 AndAlso buforKolektor.Skip(StartIndex + PozSribt - 2).Take(3).SequenceEqual(BufTail) '32 (długość JSON z kodem kreskowym 13 z elementu stream
+                    PozEtx = buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).IndexOf(CType(3, [Byte]))
+                    Do While PozEtx > 32 AndAlso buforKolektor.Skip(StartIndex + PozEtx - 2).Take(3).SequenceEqual(BufTail) '32 (długość JSON z kodem kreskowym 13 z elementu stream
                         Try
-                            Dim DanaEtdrukProduct As EtDrukResponse = System.Text.Json.JsonSerializer.Deserialize(Of EtDrukResponse)(buforKolektor.AsSpan(StartIndex, PozSribt), JsonOptions)
+                            Dim DanaEtdrukProduct As EtDrukResponse = System.Text.Json.JsonSerializer.Deserialize(Of EtDrukResponse)(buforKolektor.AsSpan(StartIndex, PozEtx), JsonOptions)
 
                             If DaneZAcK Then 'jest właściwe połączenie z serwerem (otrzymało Action Start)
                                 If DanaEtdrukProduct.Data.ToString.StartsWith("{""Action"":""Stop""") Then 'Odbieranie produktów przerwane
@@ -725,8 +725,8 @@ Public Class FormWeWy
                             End If
                         Catch ex As Exception
                         End Try
-                        StartIndex += PozSribt + 1
-                        PozSribt = buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).IndexOf(CType(3, [Byte]))
+                        StartIndex += PozEtx + 1
+                        PozEtx = buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).IndexOf(CType(3, [Byte]))
                     Loop
 
                     If DlugKompletnejLini > StartIndex Then

@@ -195,15 +195,15 @@ Module Module1
     ''' dot.
     ''' </summary>
     Public Function NumA(Liczba As Decimal) As String
-        Dim WynikCo2 As String
-        Dim CoIleDwa As Integer = 0
-        WynikCo2 = Liczba.ToString("F" & CoIleDwa)
-        Do While Liczba <> CDec(WynikCo2)
-            CoIleDwa += 1
-            WynikCo2 = Liczba.ToString("F" & CoIleDwa)
+        Dim Wynik As String
+        Dim IleMiejsc As Integer = 0
+        Wynik = Liczba.ToString("F" & IleMiejsc)
+        Do While Liczba <> CDec(Wynik)
+            IleMiejsc += 1
+            Wynik = Liczba.ToString("F" & IleMiejsc)
         Loop
 
-        Dim WynikOk As String = WynikCo2.Replace(",", ".")
+        Dim WynikOk As String = Wynik.Replace(",", ".")
 
         Return WynikOk
     End Function
