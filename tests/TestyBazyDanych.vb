@@ -106,7 +106,7 @@ Public Class TestyBazyDanych
 
         Wykonaj("UPDATE towary SET cena_det = ? WHERE kod = ?", 3.79D, Mleko)
         Wyslij(Okno.ButWyslijZmiany)
-        Assert.That(Komunikat("Liczba towarów dodanych: 0" & vbNewLine & "Liczba towarów zaktualizowanych: 1"), [Is].True, String.Join("|", Komunikaty))
+        Assert.That(Komunikaty.Last, [Does].EndWith("Liczba towarów dodanych: 0" & vbNewLine & "Liczba towarów zaktualizowanych: 1"))
         Assert.That(Pole(Mleko, "selling_price").GetDecimal, [Is].EqualTo(3.79D))
     End Sub
 
@@ -122,12 +122,12 @@ Public Class TestyBazyDanych
         Assert.That(Komunikat("Liczba towarów zaktualizowanych: 0"), [Is].True, "labels only")
         Okno.RadioSyncZmianyPozaStanem.Checked = True
         Wyslij(Okno.ButWyslijZmiany)
-        Assert.That(Komunikat("Liczba towarów zaktualizowanych: 1"), [Is].True, "all but the stock")
+        Assert.That(Komunikaty.Last, [Does].EndWith("Liczba towarów zaktualizowanych: 1"), "all but the stock")
         Assert.That(Pole(Mleko, "purchase_price").GetDecimal, [Is].EqualTo(9D))
         Assert.That(Pole(Chleb, "stock").GetDecimal, [Is].EqualTo(35.5D))
         Okno.RadioSyncWszystZmiany.Checked = True
         Wyslij(Okno.ButWyslijZmiany)
-        Assert.That(Komunikat("Liczba towarów zaktualizowanych: 1"), [Is].True, "all changes")
+        Assert.That(Komunikaty.Last, [Does].EndWith("Liczba towarów zaktualizowanych: 1"), "all changes")
         Assert.That(Pole(Chleb, "stock").GetDecimal, [Is].EqualTo(99D))
     End Sub
 
@@ -143,7 +143,7 @@ Public Class TestyBazyDanych
 
         Kol.DataBazy = "2020-01-01 00:00:00"
         Wyslij(Okno.ButWyslijZmiany)
-        Assert.That(Komunikat("Liczba towarów zaktualizowanych: 1"), [Is].True, "the collector's own products are read")
+        Assert.That(Komunikaty.Last, [Does].EndWith("Liczba towarów zaktualizowanych: 1"), "the collector's own products are read")
         Assert.That(Pole(Mleko, "name").GetString, [Is].EqualTo("Mleko 3,2% 1l"))
     End Sub
 
