@@ -676,7 +676,6 @@ Public Class FormWeWy
             Komenda.Data = "ProductStream"
             Dim bufor(512) As Byte
             Dim buforKolektor(4096) As Byte
-            Dim bufTemp(4096) As Byte
             Dim StartIndex As Integer = 0
             Dim PozEtx As Integer = -1
             Dim DlugKompletnejLini As Integer = 0
@@ -692,7 +691,7 @@ Public Class FormWeWy
                     If LiczTCPNoop > 0 Then LiczTCPNoop = 0
                     If LicznikTCP > 0 Then LicznikTCP = 0
                     ileBajtow = StrumienTCP.Read(bufor, 0, bufor.Length)
-                    bufor.ToArray.CopyTo(buforKolektor, DlugKompletnejLini)
+                    bufor.CopyTo(buforKolektor, DlugKompletnejLini)
                     DlugKompletnejLini += ileBajtow
                     PozEtx = buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).IndexOf(CType(3, [Byte]))
                     Do While PozEtx > 32 AndAlso buforKolektor.Skip(StartIndex + PozEtx - 2).Take(3).SequenceEqual(BufTail) '32 (długość JSON z kodem kreskowym 13 z elementu stream
@@ -730,8 +729,7 @@ Public Class FormWeWy
                     Loop
 
                     If DlugKompletnejLini > StartIndex Then
-                        buforKolektor.AsSpan(StartIndex, DlugKompletnejLini - StartIndex).ToArray.CopyTo(bufTemp, 0)
-                        bufTemp.AsSpan(0, DlugKompletnejLini - StartIndex).ToArray.CopyTo(buforKolektor, 0)
+                        Array.Copy(buforKolektor, StartIndex, buforKolektor, 0, DlugKompletnejLini - StartIndex)
                     End If
                     DlugKompletnejLini -= StartIndex
                     StartIndex = 0
@@ -1050,10 +1048,10 @@ Public Class FormWeWy
 
 
     Private Sub DodajPozycjeEdi(ByVal TrescLini As String, ByRef PozycjeEdi As ArrayList, ByRef ZaDlugieKody As System.Text.StringBuilder)
-        Dim Pozycje() As String = TrescLini.Split(CChar("}"))
+        Dim Pozycje() As String = TrescLini.Split("}"c)
         Dim Kod As String = "", Ilosc As String = ""
         For Each Pozycja As String In Pozycje
-            Dim tbl() As String = Pozycja.Split(CChar("{"))
+            Dim tbl() As String = Pozycja.Split("{"c)
             If tbl(0).ToLower = "kod" Then Kod = tbl(1)
             If tbl(0).ToLower = "ilosc" Then Ilosc = tbl(1)
             If Kod <> "" AndAlso Ilosc <> "" Then
@@ -1109,12 +1107,12 @@ Public Class FormWeWy
 
     Public Function SprawdzOdczytEDI(ByVal Tresc As String, ByRef ListaUzywNrEDI As ArrayList) As Boolean
         SprawdzOdczytEDI = True
-        Dim Linie() As String = Tresc.Split(CChar(vbCr))
+        Dim Linie() As String = Tresc.Split(ControlChars.Cr)
         Try
             Dim IdxKoncaDok As Integer = 0
             For Each Linia As String In Linie
                 If Linia <> "OK-SEND-TRA-EX3" And Linia <> "" Then
-                    Dim Tablica() As String = Linia.Split({CChar(":")}, 2)
+                    Dim Tablica() As String = Linia.Split({":"c}, 2)
                     IdxKoncaDok += 1
                     If IdxKoncaDok <> CInt(Tablica(0)) Then
                         Return False

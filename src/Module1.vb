@@ -203,9 +203,7 @@ Module Module1
             Wynik = Liczba.ToString("F" & IleMiejsc)
         Loop
 
-        Dim WynikOk As String = Wynik.Replace(",", ".")
-
-        Return WynikOk
+        Return Wynik.Replace(",", ".")
     End Function
 
     ''' <summary>
